@@ -32,7 +32,7 @@ Public Class ClsConnectionServer
     Dim _odbcServer As String
     Private _odbcConnectionStatus As ConnectionStatus = ConnectionStatus.OffLine
 
-    Public DatabaseFunctions As ClsDbFunctions
+    Public oDBFunctions As ClsDbFunctions
     Public OdbcConnection As New System.Data.Odbc.OdbcConnection
     Private ReadOnly _instanceClassIndex As Integer
 
@@ -45,7 +45,7 @@ Public Class ClsConnectionServer
         _classInstanceCount += 1
         _instanceClassIndex = _classInstanceCount
         _odbcConnectionStatus = ConnectionStatus.OffLine
-        DatabaseFunctions = New ClsDbFunctions(Me)
+        oDBFunctions = New ClsDbFunctions(Me)
     End Sub
     Public ReadOnly Property VersionString As String
         Get
@@ -173,7 +173,7 @@ Public Class ClsConnectionServer
 
         Dim odr As OdbcDataReader = Nothing
 
-        If Not DatabaseFunctions.FillDataReader("SELECT * FROM vw_LocalVMS", odr) Then
+        If Not oDBFunctions.bFillDataReader("SELECT * FROM vw_LocalVMS", odr) Then
             If System.Diagnostics.Debugger.IsAttached Then
                 System.Diagnostics.Debugger.Break()
             End If
@@ -307,7 +307,7 @@ Public Class ClsConnectionServer
 
         Dim strVersion As String
 
-        strVersion = DatabaseFunctions.PullConfigurationString("System.SystemSetup.PlatformConfiguration.deployment")
+        strVersion = oDBFunctions.strPullConfigurationString("System.SystemSetup.PlatformConfiguration.deployment")
         If strVersion.Length > 0 Then
             ' CoRes is set only when the deployment setting equals "coresident". An empty or
             ' different value leaves it False.
@@ -316,7 +316,7 @@ Public Class ClsConnectionServer
             End If
         End If
 
-        If Not DatabaseFunctions.FillDataReader("SELECT * FROM vw_Schemainformation WHERE IsCurrent=1", odr) Then
+        If Not oDBFunctions.bFillDataReader("SELECT * FROM vw_Schemainformation WHERE IsCurrent=1", odr) Then
             MsgBox("Unable to pull SchemaInformation data in InitVersionInfo - cannot fetch version.")
             Exit Sub
         End If

@@ -72,7 +72,7 @@ Public Class Page1_MainForm
 	''' Each failure shows a message and calls myFinalExit(False).
 	''' </summary>
 	Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-		If oConnection.bIsVersionGreaterThanOrEqualTo(2, 1, 0, 0) = False Then
+		If oConnection.IsVersionGreaterThanOrEqualTo(2, 1, 0, 0) = False Then
 			MsgBox("This tool only runs on Unity Connection 2.1(1) and later.")
 			myFinalExit(False)
 		End If

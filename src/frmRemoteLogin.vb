@@ -40,7 +40,7 @@ Public Class frmRemoteLogin
         ' The handler is attached before the background login starts, so no status change is
         ' missed. It is detached again only on Connected or LoginFailed.
         AddHandler oConnection.ConnectionStatusChange, AddressOf ODBCConnectionStatusChange
-        oConnection.bLoginODBCBackground(txtUserName.Text, txtPassword.Text, txtServerName.Text)
+        oConnection.LoginOdbcBackground(txtUserName.Text, txtPassword.Text, txtServerName.Text)
     End Sub
 
     Public Sub EnableAllControls()
@@ -71,17 +71,17 @@ Public Class frmRemoteLogin
     End Sub
 
     Private Sub ODBCConnectionStatusChange(ByVal oConnectionServer As clsConnectionServer)
-        If oConnectionServer.CurrentODBCConnectionStatus = clsConnectionServer.eConnectionStatus.Connected Then
+        If oConnectionServer.CurrentODBCConnectionStatus = clsConnectionServer.ConnectionStatus.Connected Then
             RemoveHandler oConnectionServer.ConnectionStatusChange, AddressOf ODBCConnectionStatusChange
             Page1_MainForm.Show()
             Me.Close()
-        ElseIf oConnectionServer.CurrentODBCConnectionStatus = clsConnectionServer.eConnectionStatus.LoginFailed Then
+        ElseIf oConnectionServer.CurrentODBCConnectionStatus = clsConnectionServer.ConnectionStatus.LoginFailed Then
             EnableAllControls()
             RemoveHandler oConnectionServer.ConnectionStatusChange, AddressOf ODBCConnectionStatusChange
-            MsgBox(oConnectionServer.strLastODBCConnectionError)
-        ElseIf oConnectionServer.CurrentODBCConnectionStatus = clsConnectionServer.eConnectionStatus.Not_Connected Then
+            MsgBox(oConnectionServer.LastOdbcConnectionError)
+        ElseIf oConnectionServer.CurrentODBCConnectionStatus = clsConnectionServer.ConnectionStatus.OffLine Then
             Debugger.Break()
-        ElseIf oConnectionServer.CurrentODBCConnectionStatus <> clsConnectionServer.eConnectionStatus.LoginPending Then
+        ElseIf oConnectionServer.CurrentODBCConnectionStatus <> clsConnectionServer.ConnectionStatus.LoginPending Then
             ' LoginPending falls through with the handler still attached, waiting for the next
             ' change.
             Debugger.Break()
