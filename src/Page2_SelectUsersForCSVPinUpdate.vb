@@ -249,6 +249,7 @@ Public Class Page2_SelectUsersForCSVPinUpdate
 
 
         'Open the file as a log so that any bad rows can be logged
+        oLog.StartLogging("CSV_ERRORS")
         oLog.LogAsCSV(aryCSVLine, "ERROR_REASON")
 
         'Found an alias or extension improved format

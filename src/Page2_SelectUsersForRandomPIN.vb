@@ -582,7 +582,7 @@ ErrorHandler:
 
         If (intFailureCount > 0) Then
             'Display output to user
-            oLog.Log("CSV parse complete. " & intFoundCount.ToString() & " good rows found with matching subscribers and " & intFailureCount.ToString & " rows that were malformed or did not correspond to any subscribers in the database.  You can review the failure output log file here:" & strFailureFilePath, True, True, False, False, True, False)
+            oLog.Log("CSV parse complete. " & intFoundCount.ToString() & " good rows found with matching subscribers and " & intFailureCount.ToString & " rows that were malformed or did not correspond to any subscribers in the database.  You can review the failure output log file here:" & oLogFile.CurrentLogFileName, True, True, False, False, True, False)
         End If
 
         csvParser.Close()

@@ -119,8 +119,12 @@ Public Class Page4_Execute
         oLog.Log("", False, True, False, False, False, False)
         Me.ProgressBar1.Minimum = 0
         Me.ProgressBar1.Value = 0
-        ' The count is taken from the CSV-update grid whichever mode is run.
-        Me.ProgressBar1.Maximum = Page2_SelectUsersForCSVPinUpdate.gridSubscribers.Rows.Count
+        ' The count is taken from the grid of the mode being run.
+        If Page1_MainForm.radioGenerateRandomPINs.Checked Then
+            Me.ProgressBar1.Maximum = Page2_SelectUsersForRandomPIN.gridSubscribers.Rows.Count
+        Else
+            Me.ProgressBar1.Maximum = Page2_SelectUsersForCSVPinUpdate.gridSubscribers.Rows.Count
+        End If
 
         oLog.Log("**** Resetting passwords for users with mailboxes ****", True, True, False, False, False, False)
 
@@ -150,8 +154,8 @@ Public Class Page4_Execute
 
     End Sub
     ''' <summary>
-    ''' This only sets a flag. The flag is read by bUserWantsToBail, which is called only from the
-    ''' CSV loop in ResetPasswordsFromCSV.
+    ''' This only sets a flag. The flag is read by bUserWantsToBail, which the loops in PinReset and
+    ''' ResetPasswordsFromCSV call after each selected user.
     ''' </summary>
     Private Sub buttonCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonCancel.Click
         Me.bCanceled = True
@@ -312,11 +316,14 @@ Public Class Page4_Execute
 
                     End If
 
+                    If bUserWantsToBail() Then
+                        Exit For
+                    End If
+
                 End If
 
-                ' The guard keeps Value within Maximum. Maximum is set from the row count of
-                ' Page2_SelectUsersForCSVPinUpdate, while this loop walks
-                ' Page2_SelectUsersForRandomPIN and steps once for every row, selected or not.
+                ' The guard keeps Value within Maximum. The loop steps once for every row,
+                ' selected or not.
                 If Me.ProgressBar1.Value < Me.ProgressBar1.Maximum Then
                     Me.ProgressBar1.Value = Me.ProgressBar1.Value + 1
                 End If
