@@ -9,7 +9,7 @@ bash "$stubs/UnityConnection/start.sh"
 
 # SMTP stand-in: Python's smtpd prints every message it accepts to the mail log.
 if ! ss -ltn | grep -q '127.0.0.1:25 '; then
-  nohup python3 -u -m smtpd -n -c DebuggingServer 127.0.0.1:25 >> /tmp/BulkPWEdit-smtp.log 2>&1 &
+  nohup python3 -u -W ignore -m smtpd -n -c DebuggingServer 127.0.0.1:25 >> /tmp/BulkPWEdit-smtp.log 2>&1 &
   for i in $(seq 50); do ss -ltn | grep -q '127.0.0.1:25 ' && break; sleep 0.2; done
 fi
 
