@@ -103,6 +103,8 @@ ErrorHandler:
         Select Case Me.comboSubscriberSelectionType.Text.ToLower
             Case "users in this public distribution list"
                 'special case - open dialog box
+                ' Mono keeps the last result, which would end the dialog at once.
+                frmSearchForDL.DialogResult = DialogResult.None
                 frmSearchForDL.ShowDialog()
                 If (frmSearchForDL.bCancelHit = True) Then
                     'do nothing

@@ -10,8 +10,8 @@ Public Class clsLogging
     Private strApplicationName As String
     Private LogFileWriter_unsafe As System.IO.StreamWriter = Nothing
     ''' <summary>
-    ''' This stays Nothing until StartLogging succeeds, and Log skips file output while it is
-    ''' Nothing.
+    ''' This stays Nothing until StartLogging succeeds and again after StopLogging, and Log skips
+    ''' file output while it is Nothing.
     ''' </summary>
     Private LogFileWriter As System.IO.TextWriter
     Private hndlRichTextControl As RichTextBox = Nothing
@@ -179,6 +179,7 @@ ErrorHandler:
         'Writing is complete; close the file.
         On Error Resume Next
         LogFileWriter.Close()
+        LogFileWriter = Nothing
         objEventLog.Close()
         objEventLog.Dispose()
 

@@ -145,8 +145,9 @@ Public Class frmSearchForDL
         strObjectID = ""
         strDTMFAccessID = ""
         bCancelHit = True
-        ' Hide keeps the instance alive so the caller can still read the fields.
-        Me.Hide()
+        ' Ending the dialog hides it and keeps the instance alive, so the caller can still read the
+        ' fields. Hide alone leaves the other windows disabled under Mono.
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     ''' <summary>
@@ -170,7 +171,7 @@ Public Class frmSearchForDL
         strObjectID = gridDLs.ActiveRow.Cells("ObjectID").Value.ToString()
         strDTMFAccessID = gridDLs.ActiveRow.Cells("DTMFAccessID").Value.ToString()
         bCancelHit = False
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 

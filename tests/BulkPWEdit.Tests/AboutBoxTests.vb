@@ -3,12 +3,12 @@ Public Class AboutBoxTests
     <Fact>
     Public Sub AboutBoxShowsTitleAndVersion()
         Dim strShown As String = ""
-        UiDriver.Answering(Sub() BulkPWEdit.My.MyProject.Forms.AboutBox.ShowDialog(),
+        UiThread.Run(Sub() UiDriver.Answering(Sub() BulkPWEdit.My.MyProject.Forms.AboutBox.ShowDialog(),
                            New Action(Of Form)(Sub(oForm)
                                                    Dim oAbout As AboutBox = DirectCast(oForm, AboutBox)
                                                    strShown = oAbout.LabelProductName.Text & "|" & oAbout.LabelVersion.Text
                                                    oAbout.OKButton.PerformClick()
-                                               End Sub))
+                                               End Sub)))
         Assert.Equal("BulkPWEdit|Version 1.0.0.0", strShown)
     End Sub
 
