@@ -16,7 +16,7 @@ Public Class EmailNotificationsTests
         Dim strSubject As String = "Test " & Guid.NewGuid().ToString("N")
         Assert.True(EmailNotifications.SendMail("127.0.0.1", "mailer", "pw", 25, "jsmith@example.test", strSubject, "Your PIN is 482915", "admin@example.test", "", strError, False, False), strError)
         Dim strLog As String = MailLogText()
-        Dim strMessage As String = strLog.Substring(strLog.LastIndexOf(strSubject) - 200)
+        Dim strMessage As String = strLog.Substring(strLog.LastIndexOf("MESSAGE FOLLOWS", strLog.IndexOf(strSubject)))
         Assert.Contains("482915", strMessage)
         Assert.Contains("jsmith@example.test", strMessage)
         Assert.Contains("admin@example.test", strMessage)
