@@ -13,4 +13,4 @@ if ! ss -ltn | grep -q '127.0.0.1:25 '; then
   for i in $(seq 50); do ss -ltn | grep -q '127.0.0.1:25 ' && break; sleep 0.2; done
 fi
 
-[ -f "$stubs/bin/notepad.exe" ] || dotnet build "$stubs/Notepad/Notepad.vbproj" -nologo -v q
+[ -f "$stubs/bin/NotepadStandIn.exe" ] || dotnet build "$stubs/Notepad/Notepad.vbproj" -nologo -v q

@@ -104,7 +104,9 @@ Public Class ExecutePageTests
                          ' The page enables GO when first shown; an earlier test's run has disabled it.
                          Dim oExecute As Page4_Execute = BulkPWEdit.My.MyProject.Forms.Page4_Execute
                          oExecute.buttonGO.Enabled = True
-                         ClickGo("OK", AcceptFileDialog(oExecute.SaveFileDialog1), "No", "No")
+                         ' Yes opens the CSV in Notepad (the stand-in on PATH); a failure would show "Cannot open".
+                         ClickGo("OK", AcceptFileDialog(oExecute.SaveFileDialog1), "Yes", "No")
+                         Process.Start("pkill", "-f NotepadStandIn")
                          Assert.Equal("Do you want to open CSV file", UiDriver.Messages(2))
                          Assert.StartsWith("Update complete. 0 errors and 1 warnings encountered.", UiDriver.Messages(3))
                          Assert.Equal(3, oExecute.ProgressBar1.Maximum)
