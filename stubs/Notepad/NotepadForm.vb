@@ -16,7 +16,7 @@ Public Class NotepadForm
         textFile.Dock = DockStyle.Fill
         textFile.Font = New Font(FontFamily.GenericMonospace, 9)
         Try
-            textFile.Text = IO.File.ReadAllText(strFileName)
+            textFile.Text = IO.File.ReadAllText(FindFile(strFileName))
         Catch ex As Exception
             textFile.Text = "Cannot open " & strFileName & ": " & ex.Message
         End Try
@@ -24,5 +24,26 @@ Public Class NotepadForm
         Text = IO.Path.GetFileName(strFileName) & " - Notepad"
         Size = New Size(700, 450)
     End Sub
+
+    ''' <summary>
+    ''' Mono passes a Windows path such as "C:/app/\logs\log.txt" on the command line as
+    ''' "C:/app/logslog.txt": the backslashes are taken as escapes. When the file is not there, the
+    ''' lost separators are found again from the folder names on disk.
+    ''' </summary>
+    Private Shared Function FindFile(ByVal strPath As String) As String
+        If IO.File.Exists(strPath) OrElse Not strPath.Contains("/") Then Return strPath
+        Dim strFolder As String = strPath.Substring(0, strPath.LastIndexOf("/"c))
+        Dim strRest As String = strPath.Substring(strFolder.Length + 1)
+        If Not IO.Directory.Exists(strFolder) Then Return strPath
+        For Each strEntry As String In IO.Directory.GetFileSystemEntries(strFolder)
+            Dim strName As String = IO.Path.GetFileName(strEntry)
+            If strRest = strName Then Return strEntry
+            If strRest.StartsWith(strName) AndAlso IO.Directory.Exists(strEntry) Then
+                Dim strFound As String = FindFile(strEntry & "/" & strRest.Substring(strName.Length))
+                If IO.File.Exists(strFound) Then Return strFound
+            End If
+        Next
+        Return strPath
+    End Function
 
 End Class
