@@ -180,6 +180,7 @@ Public Class ClsConnectionServer
         End If
         If odr IsNot Nothing Then
             If odr.HasRows Then
+                odr.Read()
                 _displayName = odr.Item("DisplayName").ToString
                 _primaryLocationObjectId = odr.Item("ObjectID").ToString
                 _domainName = odr.Item("SMTPDomain").ToString
@@ -207,7 +208,7 @@ Public Class ClsConnectionServer
             Exit Function
         End If
 
-        ' _odbcServer is set only by LoginOdbcBackground.
+        ' _odbcServer is set by LoginOdbcBackground and LoginOdbcBlocking.
         Dim strMsg As String = "The login attempt to " & _odbcServer & " failed." & vbCrLf & vbCrLf
         Select Case ex.Errors.Count
             Case Is > 0
@@ -231,14 +232,26 @@ Public Class ClsConnectionServer
     End Function
     Public Function LoginOdbcBlocking(ByVal strLoginName As String, ByVal strPassword As String, ByVal strServerName As String) As Boolean
 
-        Dim strConn As String = "Driver=IBM INFORMIX ODBC DRIVER;Host=" & strServerName & ";Server=ciscounity;Service=20532;Protocol=onsoctcp;Database=UnityDirDb;UID=" & strLoginName & ";PWD=" & strPassword & ";DB_LOCALE=en_us.utf8;CLIENT_LOCALE=en_us.utf8"
+        ' The builder quotes a server, login or password that holds a separator such as ; or =.
+        Dim oConnectionString As New OdbcConnectionStringBuilder("Driver=IBM INFORMIX ODBC DRIVER;Server=ciscounity;Service=20532;Protocol=onsoctcp;Database=UnityDirDb;DB_LOCALE=en_us.utf8;CLIENT_LOCALE=en_us.utf8")
+        oConnectionString("Host") = strServerName
+        oConnectionString("UID") = strLoginName
+        oConnectionString("PWD") = strPassword
+        Dim strConn As String = oConnectionString.ConnectionString
 
+        ' As in LoginOdbcBackground, an open connection is reported as Connected and kept.
+        If OdbcConnection.State = ConnectionState.Open Then
+            _odbcConnectionStatus = ConnectionStatus.Connected
+            Return True
+        End If
+        _odbcServer = strServerName
         OdbcConnection.ConnectionString = strConn
         Try
             OdbcConnection.Open()
         Catch ex As OdbcException
             _odbcConnectionStatus = ConnectionStatus.LoginFailed
-            MsgBox(GetLoginErrorString(ex))
+            _odbcLastError = GetLoginErrorString(ex)
+            MsgBox(_odbcLastError)
             Exit Function
         End Try
 
@@ -246,7 +259,7 @@ Public Class ClsConnectionServer
         _odbcLastError = ""
         FillLocationProperties()
         InitVersionInfo()
-
+        Return True
 
     End Function
     ''' <summary>
@@ -271,7 +284,12 @@ Public Class ClsConnectionServer
         _odbcPassword = strPassword
         _odbcServer = strServerName
 
-        strConn = "Driver=IBM INFORMIX ODBC DRIVER;Host=" & strServerName & ";Server=ciscounity;Service=20532;Protocol=onsoctcp;Database=UnityDirDb;UID=" & strLoginName & ";PWD=" & strPassword & ";DB_LOCALE=en_us.utf8;CLIENT_LOCALE=en_us.utf8"
+        ' The builder quotes a server, login or password that holds a separator such as ; or =.
+        Dim oConnectionString As New OdbcConnectionStringBuilder("Driver=IBM INFORMIX ODBC DRIVER;Server=ciscounity;Service=20532;Protocol=onsoctcp;Database=UnityDirDb;DB_LOCALE=en_us.utf8;CLIENT_LOCALE=en_us.utf8")
+        oConnectionString("Host") = strServerName
+        oConnectionString("UID") = strLoginName
+        oConnectionString("PWD") = strPassword
+        strConn = oConnectionString.ConnectionString
 
         OdbcConnection.ConnectionString = strConn
         ' A new worker is made on each call. WithEvents moves the DoWork and RunWorkerCompleted
@@ -323,9 +341,11 @@ Public Class ClsConnectionServer
 
         If odr Is Nothing OrElse Not odr.HasRows Then
             MsgBox("Could not find current version information from remote database in InitVersionInfo")
+            If odr IsNot Nothing Then odr.Close()
             Exit Sub
         End If
 
+        odr.Read()
         strVersion = odr("product").ToString
 
         'Now we break apart the version string - it should be of the format
@@ -333,6 +353,7 @@ Public Class ClsConnectionServer
 
         If Len(strVersion) < 6 Then
             MsgBox("Invalid version string pulled from database in InitVersionInfo on clsConnectionServer:" & strVersion)
+            odr.Close()
             Exit Sub
         End If
 
@@ -342,6 +363,7 @@ Public Class ClsConnectionServer
         ' array is 3.
         If UBound(strParts) <> 3 Then
             MsgBox("Invalid version string pulled from database in InitVersionInfo on clsConnectionServer:" & strVersion)
+            odr.Close()
             Exit Sub
         End If
 

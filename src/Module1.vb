@@ -79,16 +79,19 @@ Module Module1
       Do
         sDirBuilder = strFolderPath
         'first keep peeling back the directory because it doesn't exist
-        While System.IO.Directory.Exists(sDirBuilder) = False
+        ' A parent that cannot be read (a drive that does not exist) leaves sDirBuilder as it was,
+        ' which also ends the peeling.
+        While System.IO.Directory.Exists(sDirBuilder) = False And sDirBuilder <> sDirPeeler
           sDirPeeler = sDirBuilder
           ' At the root directory you to load a relative root e.g. \\myserver\reports. When the extract fails to load the 
           ' relative root e.g c:\reports or \reports return the empty string -> "" 
           sDirBuilder = System.IO.Directory.GetParent(sDirBuilder).ToString
         End While
 
-        ' Now, the directory exists, build it out.
+        ' Now, the directory exists, build it out. A folder that could not be created ends the
+        ' loop instead of trying it again forever.
         System.IO.Directory.CreateDirectory(sDirPeeler)
-      Loop Until System.IO.Directory.Exists(strFolderPath)
+      Loop Until System.IO.Directory.Exists(strFolderPath) Or System.IO.Directory.Exists(sDirPeeler) = False
 
     End If
     Exit Sub

@@ -206,6 +206,7 @@ Public Class Page2_SelectUsersForCSVPinUpdate
         FilePieces.HasFieldsEnclosedInQuotes = True
         ' An empty file has no header line to read.
         If FilePieces.EndOfData Then
+            FilePieces.Close()
             MsgBox("Invalid CSV file format - check the help file for CSV file format details")
             Exit Sub
         End If
@@ -260,12 +261,13 @@ Public Class Page2_SelectUsersForCSVPinUpdate
         Do While FilePieces.EndOfData <> True
             'Read each line and either add a user to the grid, or log the error with a reason in the CSV if this one cannot work
             Try
-                ' A line the parser cannot split is written to the log as a text message and
-                ' skipped. It is not counted in intBadRows.
+                ' A line the parser cannot split is written to the log as a text message,
+                ' counted in intBadRows and skipped.
                 aryCSVLine = FilePieces.ReadFields()
             Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                 If Debugger.IsAttached Then Stop
                 oLog.Log("(error) could not parse line from file:" & ex.Message, False, True, False, False, False, False)
+                intBadRows = intBadRows + 1
                 Continue Do
             End Try
             If UBound(aryCSVLine) <> intColMax Then
@@ -352,12 +354,12 @@ Public Class Page2_SelectUsersForCSVPinUpdate
         End If
 
         ' The alias is tried first, and the extension is queried only when the alias query returns
-        ' no rows. LIKE makes % and _ in a CSV value act as wildcards, so one row can match
-        ' several users, and each match is added. Single quotes are doubled so the value stays
-        ' inside the SQL string literal.
+        ' no rows. Both must match exactly, so % and _ in a CSV value are plain characters, and
+        ' each user that matches is added. Single quotes are doubled so the value stays inside
+        ' the SQL string literal.
         If Len(strAlias) > 0 Then
             'Try alias
-            strSQL = "SELECT Alias, FirstName, LastName, DisplayName, DTMFAccessID, ObjectID, CallHandlerObjectID FROM vw_Subscriber WHERE Alias LIKE '" & strAlias.Replace("'", "''") & "'"
+            strSQL = "SELECT Alias, FirstName, LastName, DisplayName, DTMFAccessID, ObjectID, CallHandlerObjectID FROM vw_Subscriber WHERE Alias = '" & strAlias.Replace("'", "''") & "'"
             If oConnection.oDBFunctions.bFillDataReader(strSQL, OdbcDataReader) AndAlso OdbcDataReader IsNot Nothing AndAlso OdbcDataReader.HasRows Then
                 While OdbcDataReader.Read
                     AddUserToGrid(OdbcDataReader("Alias").ToString, _
@@ -387,7 +389,7 @@ Public Class Page2_SelectUsersForCSVPinUpdate
 
         If Len(strExtension) > 0 Then
             'Try extension
-            strSQL = "SELECT Alias, FirstName, LastName, DisplayName, DTMFAccessID, ObjectID, CallHAndlerObjectId FROM vw_Subscriber WHERE DTMFAccessID LIKE '" & strExtension.Replace("'", "''") & "'"
+            strSQL = "SELECT Alias, FirstName, LastName, DisplayName, DTMFAccessID, ObjectID, CallHAndlerObjectId FROM vw_Subscriber WHERE DTMFAccessID = '" & strExtension.Replace("'", "''") & "'"
             If oConnection.oDBFunctions.bFillDataReader(strSQL, OdbcDataReader) AndAlso OdbcDataReader IsNot Nothing AndAlso OdbcDataReader.HasRows Then
                 While OdbcDataReader.Read
                     AddUserToGrid(OdbcDataReader("Alias").ToString, _

@@ -285,13 +285,18 @@ ErrorHandler:
             Exit Sub
         End If
         Me.Cursor = Cursors.WaitCursor
-        ' Disabled while the query runs and enabled again after the grid is bound.
+        ' Disabled while the query runs and enabled again after the grid is bound or the query
+        ' fails.
         Me.buttonAddUsersToGrid.Enabled = False
         Me.buttonNext.Enabled = False
         Me.buttonPrevious.Enabled = False
         Me.gridSubscribers.DataSource = Nothing
         If (oConnection.oDBFunctions.bFillDataSet(strSearch, Me.myDataSet) = False) Then
             If (Debugger.IsAttached) Then Debugger.Break()
+            Me.Cursor = Cursors.Default
+            Me.buttonAddUsersToGrid.Enabled = True
+            Me.buttonNext.Enabled = True
+            Me.buttonPrevious.Enabled = True
             Exit Sub
         End If
 
@@ -467,12 +472,15 @@ ErrorHandler:
         ' Checked before the grid is cleared, so an empty file leaves the current grid contents as
         ' they were.
         If csvParser.EndOfData Then
+            csvParser.Close()
             MsgBox("Invalid CSV file format - check the help file for CSV file format details")
             Exit Sub
         End If
 
         Me.gridSubscribers.DataSource = Nothing
         Me.checkSelectAll.Visible = False
+        ' Unticked so that ticking it after the import runs its change event again.
+        Me.checkSelectAll.Checked = False
         Me.DataSourceCSV.Rows.Clear()
         Me.objectIDList.Clear()
         'read the header line
@@ -538,9 +546,9 @@ ErrorHandler:
                     'add users based on extension and/or alias
                     If Not AddSubscriberByAliasOrExtension(strAliasFromCSV, strExtensionFromCSV, iErrorCode) Then
                         intFailureCount = intFailureCount + 1
-                        ' The match count distinguishes the two failures: zero means nothing
-                        ' matched, and any other value is logged as more than one match.
-                        If (iErrorCode = 0) Then
+                        ' The match count distinguishes the two failures: two means more than one
+                        ' match, and a lower count is logged as no match.
+                        If (iErrorCode < 2) Then
                             'no SQL error occurred AND no match for alias was found
                             oLogFile.LogAsCSV(strCSVFields, "No match found for user by alias or extension")
                         Else
@@ -554,7 +562,7 @@ ErrorHandler:
 
             Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                 intFailureCount = intFailureCount + 1
-                oLogFile.LogAsCSV(strCSVFields, "Invalid line format")
+                oLogFile.LogAsCSV({csvParser.ErrorLine}, "Invalid line format")
             End Try
         Loop
 

@@ -140,7 +140,8 @@ Public Class Page4_Execute
         oLog.StopLogging()
         Me.buttonExit.Enabled = True
         Me.buttonHelp.Enabled = True
-        Me.buttonPrevious.Enabled = False
+        Me.buttonPrevious.Enabled = True
+        Me.buttonGO.Enabled = True
         Me.buttonCancel.Visible = False
 
         If MsgBox("Update complete. " & oLog.ErrorCount.ToString & " errors and " & oLog.WarningCount.ToString & " warnings encountered.  View log file now?", MsgBoxStyle.YesNo, "Complete") = MsgBoxResult.Yes Then
@@ -253,7 +254,8 @@ Public Class Page4_Execute
                         If Debugger.IsAttached Then Debugger.Break()
                         oLog.Log("(error) pulling data from the grid in PinReset on Page4_Exeucte:" & ex.Message, True, True, False, False, False, False)
                         ' A failed grid read ends the whole run. Rows after this one get no reset
-                        ' and no CSV line.
+                        ' and no CSV line; the lines written so far are saved.
+                        ostreamOut.Close()
                         Exit Sub
                     End Try
 
@@ -264,7 +266,7 @@ Public Class Page4_Execute
                     strNewPin = strGetRandomNumber(currPinLen)
 
                     ' PINs of 0 or 1 digits are not sent to the server. The row is still written
-                    ' to the CSV below.
+                    ' to the CSV below, with the error in place of the PIN.
                     If strNewPin.Length > 1 Then
                         oLog.Log("    Alias=" & strAlias & ", Display Name=" & row.Cells("DisplayName").Value().ToString & ", ObjectID=" & strHomeServerObjectID & ", Corporate Email=" & strEmailAddress, True, True, False, False, False, False)
                         ' Uses the same validity check as the CSV path in ResetPasswordsFromCSV.
@@ -278,8 +280,7 @@ Public Class Page4_Execute
                                 'error resetting pin
                                 oLog.Log("(error) restting PIN:" & strError, True, True, False, False, False, False)
                                 ' From here strNewPin holds this error text instead of a PIN, so
-                                ' the CSV row and the notification email for this user both carry
-                                ' the error message.
+                                ' the CSV row carries the error message and no email is sent.
                                 strNewPin = "(error) restting PIN:" & oConnection.oDBFunctions.strWrapWithQuotesIfContainsComman(strError)
                             End If
                         Else
@@ -291,6 +292,7 @@ Public Class Page4_Execute
                     Else
                         If Debugger.IsAttached Then Debugger.Break()
                         oLog.Log("(error) invalid random PIN produced in PinReset on Page4_Execute:" & strNewPin, True, True, False, False, False, False)
+                        strNewPin = "(error) invalid random PIN produced:" & strNewPin
                     End If
 
                     'write data to CSV file
@@ -300,12 +302,17 @@ Public Class Page4_Execute
                     Catch ex As Exception
                         If Debugger.IsAttached Then Debugger.Break()
                         MsgBox("Failed to write CSV header line to output file.  File name=" & SaveFileDialog1.FileName & ", error=" & ex.ToString)
+                        ' Closing saves the lines written so far and releases the file.
+                        Try
+                            ostreamOut.Close()
+                        Catch
+                        End Try
                         Exit Sub
                     End Try
 
-                    ' The email is sent after the CSV line is written, and the body uses whatever
-                    ' strNewPin holds at this point.
-                    If EmailSettingsEnabled Then
+                    ' The email is sent after the CSV line is written, and only when the PIN was
+                    ' reset: strNewPin then holds the new PIN, not an error.
+                    If EmailSettingsEnabled AndAlso Not strNewPin.StartsWith("(error)") Then
 
                         If strEmailAddress.Length = 0 Then
                             oLog.Log("(warning) user had no corporate email address and cannot recieve an email notification, alias=" & strAlias, True, True, False, False, False, False)
@@ -650,7 +657,9 @@ Public Class Page4_Execute
         If iValue = 1 Then
             oConnection.oDBFunctions.AddCommandParam("pCantChange", OdbcType.SmallInt, "0")
         End If
-        oConnection.oDBFunctions.ExecuteProc(strError)
+        If Not oConnection.oDBFunctions.ExecuteProc(strError) Then
+            oLog.Log("(error) setting override value:" & strError, True, True, False, False, False, False)
+        End If
 
     End Sub
     Private Sub setPWDoesNotExpire(ByVal strSubscriberObjectID As String, ByVal iValue As Integer, ByVal bPIN As Boolean)
@@ -673,7 +682,9 @@ Public Class Page4_Execute
         End If
         oConnection.oDBFunctions.AddCommandParam("pUserObjectID", OdbcType.Char, strSubscriberObjectID)
         oConnection.oDBFunctions.AddCommandParam("pDoesntExpire", OdbcType.SmallInt, iValue.ToString)
-        oConnection.oDBFunctions.ExecuteProc(strError)
+        If Not oConnection.oDBFunctions.ExecuteProc(strError) Then
+            oLog.Log("(error) setting override value:" & strError, True, True, False, False, False, False)
+        End If
     End Sub
     Private Sub setPWCannotChange(ByVal strSubscriberObjectID As String, ByVal iValue As Integer, ByVal bPIN As Boolean)
         Dim strError As String = ""
@@ -698,7 +709,9 @@ Public Class Page4_Execute
         If iValue = 1 Then
             oConnection.oDBFunctions.AddCommandParam("pCredMustChange", OdbcType.SmallInt, "0")
         End If
-        oConnection.oDBFunctions.ExecuteProc(strError)
+        If Not oConnection.oDBFunctions.ExecuteProc(strError) Then
+            oLog.Log("(error) setting override value:" & strError, True, True, False, False, False, False)
+        End If
 
     End Sub
 

@@ -144,7 +144,7 @@ Public Class ClsDbFunctions
             Return
         End If
 
-        Dim iTemp As Integer
+        Dim lTemp As Long
         Dim dtTemp As DateTime
         Dim strQuerySafe As String
         Select Case enumType
@@ -165,7 +165,8 @@ Public Class ClsDbFunctions
                 _strCommand = _strCommand & strParamName & "='" & strQuerySafe & "'::" & "datetime year to fraction,"
 
             Case OdbcType.BigInt, OdbcType.Int, OdbcType.SmallInt, OdbcType.TinyInt
-                If Integer.TryParse(strValue.Trim(), iTemp) = False Then
+                'BigInt takes the 64-bit range, the other types the 32-bit Integer range
+                If Long.TryParse(strValue.Trim(), lTemp) = False OrElse (enumType <> OdbcType.BigInt AndAlso (lTemp > Integer.MaxValue OrElse lTemp < Integer.MinValue)) Then
                     If Debugger.IsAttached Then Debugger.Break()
                     Logger.Log("(error) Invalid integer value passed into AddCommandParam - strValue=" & strValue & ", Param name=" & strParamName, True, True, False, False, False, False)
                 Else
@@ -262,15 +263,21 @@ Public Class ClsDbFunctions
                     'no value was supplied for the colummNamme - just grab the vaule in the first column
 
                     Try
-                        MsgBox("" & oReader(0).ToString)
+                        If Debugger.IsAttached Then MsgBox("" & oReader(0).ToString)
                         strObjectIdReturn = oReader(0).ToString
                     Catch ex As Exception
-                        MsgBox("exception message is   " & ex.Message)
+                        strError = "Stored Procedure raised an error: " & ex.Message & vbCrLf & strExecuteString
+                        CallStoredProc = False
 
                     End Try
 
                 Else
-                    strObjectIdReturn = oReader(strObjectIdColumnName).ToString
+                    Try
+                        strObjectIdReturn = oReader(strObjectIdColumnName).ToString
+                    Catch ex As Exception
+                        strError = "Stored Procedure raised an error: " & ex.Message & vbCrLf & strExecuteString
+                        CallStoredProc = False
+                    End Try
 
                 End If
             End If
@@ -278,7 +285,7 @@ Public Class ClsDbFunctions
 
 CleanUp:
         Try
-            oReader.Close()
+            If oReader IsNot Nothing Then oReader.Close()
             oCommand.Dispose()
         Catch ex As Exception
             If Debugger.IsAttached Then Debugger.Break()
@@ -297,6 +304,7 @@ CleanUp:
         Logger.Log("[debug] entering CallStoredPRoc_NoRet", True, False, False, True, False, False)
 
         CallStoredProc_NoRet = False
+        strError = ""
         If strExecuteString.Length = 0 Then
             strError = "(error) invalid executeString value passed into CallSToredPRoc_NoRet"
             Return False
@@ -346,7 +354,7 @@ CleanUp:
             oReader = oCommand.ExecuteReader
         Catch ex As Exception
             If Debugger.IsAttached Then Debugger.Break()
-            MsgBox("")
+            Logger.Log("(error) in FetchPrimaryDtmfAccessId in modDBFunctions:" & ex.Message, True, True, False, False, False, False)
         End Try
         If oReader IsNot Nothing AndAlso (oReader.HasRows = True) Then
             oReader.Read()
@@ -431,6 +439,7 @@ CleanUp:
         End If
         If (oReader Is Nothing) OrElse (oReader.HasRows = False) Then
             strMatchDescription = "No matches found"
+            If oReader IsNot Nothing Then oReader.Close()
             Return False
         End If
         'Return True If (one match For alias And extension) Or (two matches For alias And NO extension) Or (two matches for extension And NO alias)
@@ -562,6 +571,7 @@ CleanUp:
             If Debugger.IsAttached Then Debugger.Break()
         Else
             dsTemp = ConvertDataReaderToDataSet(oReader)
+            If oReader IsNot Nothing Then oReader.Close()
             bReturn = True
         End If
         Return bReturn
@@ -601,8 +611,8 @@ CleanUp:
             ' create the result table
             dtTemp = New DataTable
 
-            ' check to see that the datareader returned a schema table - must check for DBNull
-            If IsDBNull(dtReader) = False Then
+            ' check to see that the datareader returned a schema table - Nothing when there is none
+            If dtReader IsNot Nothing Then
                 ' iterate through the schema and populate the table schema
                 ' in the result table
                 For iColumn = 0 To dtReader.Rows.Count - 1

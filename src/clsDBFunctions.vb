@@ -160,9 +160,9 @@ Public Class clsDBFunctions
             Exit Function
         End If
 
-        'surround with quotes if the string contains a comma
+        'surround with quotes if the string contains a comma, doubling any quotes inside it
         If strString.Contains(",") Then
-            strWrapWithQuotesIfContainsComman = ControlChars.Quote & strString.Trim & ControlChars.Quote
+            strWrapWithQuotesIfContainsComman = ControlChars.Quote & strString.Trim.Replace(ControlChars.Quote, ControlChars.Quote & ControlChars.Quote) & ControlChars.Quote
         Else
             strWrapWithQuotesIfContainsComman = strString.Trim
         End If
@@ -204,7 +204,7 @@ Public Class clsDBFunctions
 
         End If
 
-        Dim iParam As Integer
+        Dim lParam As Long
 
         Select Case enumType
 
@@ -235,9 +235,10 @@ Public Class clsDBFunctions
             Case OdbcType.BigInt, OdbcType.Int, OdbcType.SmallInt, OdbcType.TinyInt
 
 
-                ' This checks against the 32-bit Integer range even for BigInt. A value such as
-                ' 3000000000 is logged and the parameter is dropped.
-                If Integer.TryParse(strValue.Trim, iParam) = False Then
+                ' BigInt takes the 64-bit range and the other types the 32-bit Integer range. A
+                ' value outside it, such as 3000000000 for Int, is logged and the parameter is
+                ' dropped.
+                If Long.TryParse(strValue.Trim, lParam) = False OrElse (enumType <> OdbcType.BigInt AndAlso (lParam > Integer.MaxValue OrElse lParam < Integer.MinValue)) Then
                     If Debugger.IsAttached Then Debugger.Break()
                     oLog.Log("(error) Invalid integer value passed into AddCommandParam - strValue=" & strValue & ", Param name=" & strParamName, True, True, False, False, False, False)
                     Exit Sub
@@ -356,23 +357,29 @@ Public Class clsDBFunctions
 
                     Try
 
-                        MsgBox(rsReader.Item(0).ToString & "")
+                        If Debugger.IsAttached Then MsgBox(rsReader.Item(0).ToString & "")
 
                         strObjectIDReturn = rsReader.Item(0).ToString
 
                     Catch ex As Exception
 
-                        MsgBox("exception message is   " & ex.Message)
+                        strError = "Stored Procedure raised an error: " & ex.Message & vbNewLine & strExecuteString
+                        CallStoredProc = False
                     End Try
 
                 ElseIf CallStoredProc Then
-                    strObjectIDReturn = rsReader.Item(strObjectIDColumnName).ToString
+                    Try
+                        strObjectIDReturn = rsReader.Item(strObjectIDColumnName).ToString
+                    Catch ex As Exception
+                        strError = "Stored Procedure raised an error: " & ex.Message & vbNewLine & strExecuteString
+                        CallStoredProc = False
+                    End Try
                 End If
 
             End If
         End If
         Try
-            rsReader.Close()
+            If rsReader IsNot Nothing Then rsReader.Close()
             rsReader = Nothing
             rsCommand.Dispose()
             rsCommand = Nothing
@@ -388,9 +395,8 @@ Public Class clsDBFunctions
         Dim rsReader As OdbcDataReader = Nothing
 
         CallStoredProc_NoRet = False
+        strError = ""
 
-        ' strError is not reset here, so callers must pass an empty string. Any text already in it
-        ' makes the call report failure.
         If strExecuteString.Length = 0 Then
 
             strError = "(error) invalid executeString value passed into CallSToredPRoc_NoRet"
@@ -447,7 +453,7 @@ Public Class clsDBFunctions
             rsReader = rsCommand.ExecuteReader()
         Catch ex As Exception
             If Debugger.IsAttached Then Debugger.Break()
-            MsgBox("")
+            oLog.Log("(error) in strFetchPrimaryDTMFAccessID in modDBFunctions:" & ex.Message, True, True, False, False, False, False)
         End Try
 
         If Not rsReader Is Nothing Then
@@ -542,6 +548,7 @@ Public Class clsDBFunctions
         If rsReader Is Nothing OrElse rsReader.HasRows = False Then
 
             strMatchDescription = "No matches found"
+            If rsReader IsNot Nothing Then rsReader.Close()
             Exit Function
 
         Else
@@ -711,6 +718,7 @@ Public Class clsDBFunctions
         Else
 
             dsTemp = convertDataReaderToDataSet(drTemp)
+            If drTemp IsNot Nothing Then drTemp.Close()
             bFillDataSet = True
 
         End If
@@ -746,7 +754,7 @@ Public Class clsDBFunctions
             Dim dtTemp As New DataTable
             Dim i As Integer
 
-            If Not IsDBNull(dtSchema) Then
+            If dtSchema IsNot Nothing Then
 
                 For i = 0 To dtSchema.Rows.Count - 1
                     drRow = dtSchema.Rows(i)

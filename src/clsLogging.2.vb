@@ -173,6 +173,8 @@ ErrorHandler:
 		Try
 			' Called for its side effect of setting _currentLogFileName, which the next line
 			' opens.
+			' A file still open from an earlier start is closed first.
+			If _logFileWriter IsNot Nothing Then _logFileWriter.Close()
 			Dim strJunk As String = GenerateLogFileName(strBaseLogName)
 			' False overwrites. The timestamp has one-second resolution, so two starts with the
 			' same base name in the same second share one file.
@@ -257,9 +259,9 @@ ErrorHandler:
 			On Error GoTo ErrorHandler
 
 			If (Len(_hndlRichTextControl.Text) > MaxCharsInRte) Then
-				' Once the box holds more than 20000 characters, a 10000-character block near the
-				' start is deleted so the oldest text goes and the box stays bounded.
-				_hndlRichTextControl.Select(1, CharsToRemoveWhenMaxReached)
+				' Once the box holds more than 20000 characters, the first 10000 characters are
+				' deleted so the oldest text goes and the box stays bounded.
+				_hndlRichTextControl.Select(0, CharsToRemoveWhenMaxReached)
 				_hndlRichTextControl.SelectedText = ""
 			End If
 
@@ -304,11 +306,11 @@ ErrorHandler:
 		If Not bSkipErrorCount Then
 			'Bump the count and color it
 			If strLogString.Contains("(error)") Then
-				_errorCount = _errorCount + 1
+				Threading.Interlocked.Increment(_errorCount)
 				bColor = Color.Red
 			End If
 			If strLogString.Contains("(warning)") Then
-				_warningCount += 1
+				Threading.Interlocked.Increment(_warningCount)
 				bColor = Color.Magenta
 			End If
 			If bIsDebugOutput Then

@@ -164,6 +164,8 @@ ErrorHandler:
         lWarningCount = 0
 
         Try
+            ' A file still open from an earlier start is closed first.
+            If Not LogFileWriter Is Nothing Then LogFileWriter.Close()
             strGenerateLogFileName(strBaseLogName)
 
             LogFileWriter_unsafe = My.Computer.FileSystem.OpenTextFileWriter(strCurrentLogFileName, False)
@@ -191,7 +193,7 @@ ErrorHandler:
         Dim strFilePart As String = ""
         Dim strTemp As String = ""
 
-        strTemp = Format(Now, "yyMMdd_hh_mm_ss")
+        strTemp = Format(Now, "yyMMdd_HH_mm_ss")
         ' The application name is worked out again from the executable path, replacing the value
         ' set in the constructor.
         strApplicationName = IO.Path.GetFileName(Windows.Forms.Application.ExecutablePath)
@@ -254,7 +256,7 @@ ErrorHandler:
         If Len(hndlRichTextControl.Text) > iMaxCharsInRTE Then
             ' Once the control holds more than 20000 characters, 10000 are cut from the front, so
             ' the on-screen log stays bounded and the newest lines are kept.
-            hndlRichTextControl.Select(1, iCharsToRemoveWhenMaxReached)
+            hndlRichTextControl.Select(0, iCharsToRemoveWhenMaxReached)
             hndlRichTextControl.SelectedText = ""
         End If
 
@@ -294,11 +296,11 @@ ErrorHandler:
         ' With bSkipErrorCount set, the line stays black and is not counted.
         If bSkipErrorCount = False Then
             If strLogString.Contains("(error)") Then
-                lErrorCount = lErrorCount + 1
+                Threading.Interlocked.Increment(lErrorCount)
                 iColor = Color.Red
             End If
             If strLogString.Contains("(warning)") Then
-                lWarningCount = lWarningCount + 1
+                Threading.Interlocked.Increment(lWarningCount)
                 iColor = Color.Magenta
             End If
 
@@ -356,10 +358,10 @@ ErrorHandler:
         End If
 
         For Each strTemp In strParts
-            ' Only fields that contain a comma are wrapped in quotes. For example, the fields a
-            ' and b,c give the line a,"b,c".
+            ' Only fields that contain a comma are wrapped in quotes, with any quotes in them
+            ' doubled. For example, the fields a and b,c give the line a,"b,c".
             If strTemp.Contains(",") Then
-                strLineOutput += """" + strTemp + """" + ","
+                strLineOutput += """" + strTemp.Replace("""", """""") + """" + ","
             Else
                 strLineOutput += strTemp + ","
             End If
@@ -388,7 +390,7 @@ ErrorHandler:
 
         For Each strTemp In strOriginalLineParts
             If strTemp.Contains(",") Then
-                strLineOutput += """" & strTemp & """" & ","
+                strLineOutput += """" & strTemp.Replace("""", """""") & """" & ","
             Else
                 strLineOutput += strTemp & ","
             End If

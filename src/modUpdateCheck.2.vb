@@ -115,6 +115,8 @@ Module ModUpdateCheck
         myStreamReader = New StreamReader(myStream, myEncoding)
 
         GetUrl = myStreamReader.ReadToEnd()
+        myStreamReader.Close()
+        myWebResponse.Close()
 
     End Function
 
@@ -128,7 +130,7 @@ Module ModUpdateCheck
         strResult = ""
         PadVersionString = ""
 
-        If Len(strVersionString) >= 4 Then
+        If Len(strVersionString) > 0 Then
 
             strSplit = strVersionString.Split(New Char() {"."c})
             For iloop = 0 To UBound(strSplit, 1)

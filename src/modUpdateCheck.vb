@@ -110,6 +110,9 @@ Module modUpdateCheck
         Dim streamReader As New System.IO.StreamReader(stream, encoding)
         'Save to web site to string
         strResponse = streamReader.ReadToEnd()
+        'Release the reader, its stream and the connection
+        streamReader.Close()
+        Response.Close()
         Return strResponse
 
     End Function
@@ -121,7 +124,7 @@ Module modUpdateCheck
         Dim strworkversion As String = ""
         Dim strversionarray() As String = Nothing
         PadVersionString = ""
-        If Len(strVersionString) < 4 Then Exit Function
+        If Len(strVersionString) = 0 Then Exit Function
         'Add overrides so we ensure vers numbers are in desired format
         strversionarray = strVersionString.Split(CType(".", Char))
         For i As Integer = 0 To UBound(strversionarray)

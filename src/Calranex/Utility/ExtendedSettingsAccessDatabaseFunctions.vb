@@ -100,6 +100,7 @@ Public NotInheritable Class ExtendedSettingsAccessDatabaseFunctions
         pToAddress = ""
         pNotificationsEnabled = False
         pUseSsl = False
+        pBody = ""
         If _accessOleConnection Is Nothing OrElse _accessOleConnection.State <> ConnectionState.Open Then
             oLog.Log("(error) in GetEmailNotificationSettings on ExtendedSettingsAccessDatabaseFunctions: database connection not open.", True, True, False, False, False, False)
             Return False
