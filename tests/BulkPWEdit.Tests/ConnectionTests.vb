@@ -47,7 +47,9 @@ Public Class ConnectionTests
     <Fact>
     Public Sub LoginReadsTheServersVersionAndLocation()
         UiThread.Run(Sub()
-                         UiThread.EnsureLoggedIn()
+                         oConnection.OdbcConnection.Close()
+                         Assert.True(oConnection.LoginOdbcBlocking(UiThread.strLogin, UiThread.strPassword, UiThread.strServer))
+                         Assert.Empty(UiDriver.Messages)
                          Assert.Equal("12.5(1.1190021-7)", oConnection.VersionString)
                          Assert.True(oConnection.IsVersionGreaterThanOrEqualTo(2, 1, 0, 0))
                          Assert.False(oConnection.IsVersionGreaterThanOrEqualTo(12, 5, 2, 0))

@@ -40,6 +40,31 @@ Public Class CsvUpdatePageTests
                      End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AliasWithAnUnderscoreMatchesOnlyThatUser()
+        Dim strCsv As String = WriteCsv("ALIAS,PIN", "li_wei,135246")
+        UiThread.Run(Sub()
+                         UiThread.EnsureLoggedIn()
+                         RunSql("INSERT INTO tbl_User (ObjectID, Alias, DisplayName, LocationObjectID, MailboxStoreObjectID) " &
+                                "SELECT v.ID, v.Alias, v.Alias, LocationObjectID, MailboxStoreObjectID FROM tbl_User, " &
+                                "(VALUES ('0d1e2f30-0000-4000-8000-000000000101', 'li_wei'), ('0d1e2f30-0000-4000-8000-000000000102', 'li.wei')) v(ID, Alias) " &
+                                "WHERE tbl_User.Alias = 'kpatel'")
+                         Try
+                             Dim oPage As Page2_SelectUsersForCSVPinUpdate = PickCsv(strCsv, "OK")
+                             Assert.Equal({"li_wei"}, GridValues(oPage.gridSubscribers, "Alias"))
+                             oPage.Hide()
+                         Finally
+                             RunSql("DELETE FROM tbl_User WHERE Alias IN ('li_wei', 'li.wei')")
+                         End Try
+                     End Sub)
+    End Sub
+
+    Private Shared Sub RunSql(ByVal strSql As String)
+        Using oCommand As New Odbc.OdbcCommand(strSql, oConnection.OdbcConnection)
+            oCommand.ExecuteNonQuery()
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("NAME,PIN", "No ALIAS or EXTENSION column")>
     <InlineData("PRIMARY_EXTENSION,NOTES", "No PIN or PASSWORD column")>

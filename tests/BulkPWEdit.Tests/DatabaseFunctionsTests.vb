@@ -50,6 +50,49 @@ Public Class DatabaseFunctionsTests
                              Assert.False(.ExecuteProc(strError))
                          End With
                          Assert.StartsWith("(error)", strError)
+
+                         ' The error of the call before is not reported again.
+                         With oConnection.oDBFunctions
+                             .StartNewCommand("csp_credentialmodify", True)
+                             .AddCommandParam("pCredentialType", OdbcType.Int, "3")
+                             .AddCommandParam("pUserObjectID", OdbcType.Char, strUser)
+                             .AddCommandParam("pCredMustChange", OdbcType.SmallInt, "0")
+                             Assert.True(.ExecuteProc(strError), strError)
+                         End With
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProcedureCallThatReturnsAnIdShowsNoBoxAndReportsAColumnItCannotRead()
+        UiThread.Run(Sub()
+                         UiThread.EnsureLoggedIn()
+                         Dim strError As String = "", strObjectID As String = ""
+                         With oConnection.oDBFunctions
+                             .StartNewCommand("csp_credentialmodify", True)
+                             .AddCommandParam("pCredentialType", OdbcType.Int, "4")
+                             .AddCommandParam("pUserObjectID", OdbcType.Char, "0d1e2f30-0000-4000-8000-000000000005")
+                             .AddCommandParam("pCredMustChange", OdbcType.SmallInt, "0")
+                             Assert.True(.ExecuteProc(strError, strObjectID), strError)
+                             Assert.Empty(UiDriver.Messages)
+
+                             .StartNewCommand("csp_credentialmodify", True)
+                             .AddCommandParam("pCredentialType", OdbcType.Int, "4")
+                             .AddCommandParam("pUserObjectID", OdbcType.Char, "0d1e2f30-0000-4000-8000-000000000005")
+                             .AddCommandParam("pCredMustChange", OdbcType.SmallInt, "0")
+                             Assert.False(.ExecuteProc(strError, strObjectID, "ObjectID"))
+                             Assert.StartsWith("Stored Procedure raised an error", strError)
+                         End With
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DataSetOfAStatementWithoutRowsHoldsTheRowsAffected()
+        UiThread.Run(Sub()
+                         UiThread.EnsureLoggedIn()
+                         Dim dsResult As New DataSet
+                         Assert.True(oConnection.oDBFunctions.bFillDataSet("UPDATE vw_Configuration SET Value = Value WHERE FullName = 'none'", dsResult))
+                         Assert.Equal("RowsAffected", dsResult.Tables(0).Columns(0).ColumnName)
+                         Assert.Equal("0", dsResult.Tables(0).Rows(0)(0).ToString())
                      End Sub)
     End Sub
 

@@ -101,7 +101,7 @@ Public Class ExecutePageTests
                          oOptions.MinimumPinLen.Value = 7
                          oOptions.MaximumPinLength.Value = 7
                          UiDriver.Answering(Sub() oOptions.buttonNext.PerformClick())
-                         ' The page enables GO when first shown; an earlier test's run has disabled it.
+                         ' The page enables GO when first shown; an earlier test may have disabled it.
                          Dim oExecute As Page4_Execute = BulkPWEdit.My.MyProject.Forms.Page4_Execute
                          oExecute.buttonGO.Enabled = True
                          ' Yes opens the CSV in Notepad (the stand-in on PATH); a failure would show "Cannot open".
@@ -159,6 +159,56 @@ Public Class ExecutePageTests
                                  Assert.DoesNotMatch("(.)\1", strPin)
                              Next
                          Next
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CancelDuringARandomPinRunStopsAfterTheCurrentUser()
+        UiThread.Run(Sub()
+                         Dim oRandom As Page2_SelectUsersForRandomPIN = RandomPinPageTests.ShowMode("Users in this extension range")
+                         oRandom.textExtLow.Text = "1003"
+                         oRandom.textExtHigh.Text = "1004"
+                         UiDriver.Answering(Sub() oRandom.buttonAddUsersToGrid.PerformClick())
+                         oRandom.checkSelectAll.Checked = True
+                         oRandom.Hide()
+                         OptionsPageTests.ShowOptions(True).Hide()
+                         Dim strLchen As String = CredentialField("lchen", 4, "Credentials")
+                         Dim oExecute As Page4_Execute = BulkPWEdit.My.MyProject.Forms.Page4_Execute
+                         oExecute.Show()
+                         oExecute.buttonGO.Enabled = True
+                         ' As a click on Cancel does while the first user is being reset.
+                         oExecute.bCanceled = True
+                         ClickGo("OK", AcceptFileDialog(oExecute.SaveFileDialog1), "Yes", "No", "No")
+                         Assert.StartsWith("Are you sure you want to stop the bulk password reset operation?", UiDriver.Messages(2))
+                         Dim strLines() As String = IO.File.ReadAllLines(oExecute.SaveFileDialog1.FileName)
+                         Assert.Equal(2, strLines.Length)
+                         Assert.True(CredentialIs("bobrien", 4, strLines(1).Split(","c)(5)))
+                         Assert.Equal(strLchen, CredentialField("lchen", 4, "Credentials"))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CsvFolderThatCannotBeCreatedEndsTheAttempt()
+        Dim strFolder As String = IO.Path.Combine(WriteCsv("a file where the folder's parent should be"), "CSV")
+        Assert.True(Threading.Tasks.Task.Run(Sub() CreateTemporaryFolder(strFolder, True)).Wait(10000))
+        Assert.False(IO.Directory.Exists(strFolder))
+    End Sub
+
+    <Fact>
+    Public Sub LogFileKeepsItsLinesWhenLoggingStartsAgainAndTakesNoneAfterItStops()
+        UiThread.Run(Sub()
+                         Dim oLogFile As New clsLogging(False, 30, Nothing, False, False)
+                         Dim oRead As Func(Of String, String) = Function(strName) IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "logs", strName.Split("\"c).Last()))
+                         oLogFile.StartLogging("FirstRun")
+                         Dim strFirst As String = oLogFile.CurrentLogFileName
+                         oLogFile.Log("line of the first run")
+                         oLogFile.StartLogging("SecondRun")
+                         oLogFile.Log("line of the second run")
+                         oLogFile.StopLogging()
+                         oLogFile.Log("line after the stop")
+                         Assert.Empty(UiDriver.Messages)
+                         Assert.Contains("line of the first run", oRead(strFirst))
+                         Assert.Contains("line of the second run", oRead(oLogFile.CurrentLogFileName))
                      End Sub)
     End Sub
 

@@ -55,6 +55,12 @@ Public Class RandomPinPageTests
                                        "You must enter a number for the high extension value",
                                        "Only numbers are allowed for the high and low extension range values",
                                        "The low extension value must be lower than the high extension value"}, lstMessages)
+                         ' The database cannot read "1,000" as a number: the query fails and the page stays usable.
+                         oPage.textExtLow.Text = "1,000"
+                         oPage.textExtHigh.Text = "2000"
+                         AddUsers(oPage)
+                         Assert.True(oPage.buttonAddUsersToGrid.Enabled AndAlso oPage.buttonNext.Enabled AndAlso oPage.buttonPrevious.Enabled)
+                         Assert.Equal(Cursors.Default, oPage.Cursor)
 
                          oPage.textExtLow.Text = "1004"
                          oPage.textExtHigh.Text = "5001"
@@ -84,6 +90,9 @@ Public Class RandomPinPageTests
                                        "kpatel,Invalid column count"}, IO.File.ReadAllLines(strFailures))
                          ' The repeated jsmith row adds no second row; the imported rows come ticked.
                          Assert.Equal("bobrien,jsmith", GridAliases(oPage.gridSubscribers))
+                         Assert.Equal({"True", "True"}, GridValues(oPage.gridSubscribers, "Selected"))
+                         ' Imported again with the select-all box still ticked, the rows come ticked again.
+                         AddUsers(oPage, "OK")
                          Assert.Equal({"True", "True"}, GridValues(oPage.gridSubscribers, "Selected"))
                          oPage.Hide()
                      End Sub)
