@@ -132,6 +132,8 @@ Public Class Page4_Execute
         ' used.
         If (Page1_MainForm.radioGenerateRandomPINs.Checked) Then
             PinReset()
+            ' An earlier CSV run may have pointed Previous at the CSV page.
+            formPrev = Page3_Options
         Else
             ResetPasswordsFromCSV()
             formPrev = Page2_SelectUsersForCSVPinUpdate

@@ -115,7 +115,7 @@ Public Class ClsDbFunctions
 
         If (Len(strString) <> 0) Then
             If strString.Contains(",") Then
-                strReturn = """" + strString.Trim + """"
+                strReturn = """" + strString.Trim.Replace("""", """""") + """"
             Else
                 strReturn = strString.Trim
             End If

@@ -378,7 +378,7 @@ ErrorHandler:
 		' A value holding a comma is wrapped in quotes: ("a", "b,c") gives a,"b,c".
 		For Each bValue In strParts
 			If bValue.Contains(",") Then
-				sbResult.Append("""" & bValue & """,")
+				sbResult.Append("""" & bValue.Replace("""", """""") & """,")
 			Else
 				sbResult.Append(bValue & ",")
 			End If
@@ -410,7 +410,7 @@ ErrorHandler:
 
 		For Each bValue In strOriginalLineParts
 			If bValue.Contains(",") Then
-				sbResult.Append("""" & bValue & """,")
+				sbResult.Append("""" & bValue.Replace("""", """""") & """,")
 			Else
 				sbResult.Append(bValue & ",")
 			End If
