@@ -10,7 +10,7 @@ Public Class Page1_MainForm
 
 	' ----------------------------------------------------------------
     ' Additional Buttons
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonPrevious.Click
+    Private Sub buttonPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonPrevious.Click
         ' Do Nothing
     End Sub
 
@@ -71,7 +71,7 @@ Public Class Page1_MainForm
 	''' Startup checks run in this order: server version, log file access, then standalone install.
 	''' Each failure shows a message and calls myFinalExit(False).
 	''' </summary>
-	Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub Page1_MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		If oConnection.IsVersionGreaterThanOrEqualTo(2, 1, 0, 0) = False Then
 			MsgBox("This tool only runs on Unity Connection 2.1(1) and later.")
 			myFinalExit(False)

@@ -4,16 +4,16 @@ Imports Infragistics.Win.UltraWinDataSource
 
 Public Class Page2_SelectUsersForCSVPinUpdate
 
-    Private Sub Page3_SelectUsers_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub Page2_SelectUsersForCSVPinUpdate_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Me.labelTitle.Text = "Select CSV File"
     End Sub
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub Page2_SelectUsersForCSVPinUpdate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.formPrev = Page1_MainForm
         Me.formNext = Page3_Options
         Me.buttonPrevious.Enabled = True
         ' Next stays disabled until a CSV load produces at least one matched user.
         Me.buttonNext.Enabled = False
-    End Sub 'Form1_Load
+    End Sub 'Page2_SelectUsersForCSVPinUpdate_Load
     ''' <summary>
     ''' Proceeds only if at least one row is checked. As a side effect, it also enables the GO
     ''' button on Page4_Execute.
@@ -450,7 +450,7 @@ Public Class Page2_SelectUsersForCSVPinUpdate
             MsgBox("Error adding new user row to DataSourceCSV in AddUserToGrid:" & ex.Message)
         End Try
     End Sub
-    Private Sub Page4_SelectUsers_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize
+    Private Sub Page2_SelectUsersForCSVPinUpdate_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize
         ' Keeps the label 53 pixels above the form's bottom edge. Example: a form 500 high and a
         ' label 13 high give Top = 434.
         Me.lblUsersInGrid.Top = Me.Size.Height - Me.lblUsersInGrid.Size.Height - 53

@@ -16,7 +16,7 @@ Public Class Page2_SelectUsersForRandomPIN
     ''' ReloadData sets the title to "Select Subscribers"; this line runs afterwards, so "Select
     ''' Users" is what shows.
     ''' </summary>
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub Page2_SelectUsersForRandomPIN_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ReloadData()
         Me.labelTitle.Text = "Select Users"
     End Sub
@@ -715,7 +715,7 @@ ErrorHandler:
 
     End Sub
 
-    Private Sub Page4_SelectUsers_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub Page2_SelectUsersForRandomPIN_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 
         ' Keeps the label 53 px above the form's bottom edge. For example, at the minimum height
         ' of 500 with a 13 px label, Top is 434.

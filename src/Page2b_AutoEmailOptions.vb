@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 
 Public Class Page2b_AutoEmailOptions
 
-	Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub Page2b_AutoEmailOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 		'do base class
 		ReloadData()
