@@ -16,14 +16,14 @@ Public Class Page3_Options
     End Sub
 
     Public Overrides Function bOKToProceed() As Boolean
-        Dim iMinPinLength, IMaxPinLength As Integer
+        Dim iMinPinLength, iMaxPinLength As Integer
         ' Value is a Decimal, parsed through its text. A failed parse leaves 0.
         Int32.TryParse(MinimumPinLen.Value.ToString, iMinPinLength)
-        Int32.TryParse(MaximumPinLength.Value.ToString, IMaxPinLength)
+        Int32.TryParse(MaximumPinLength.Value.ToString, iMaxPinLength)
         ' The length check applies only to random PINs. Otherwise the range box is hidden and its
         ' values are ignored.
         If Page1_MainForm.radioGenerateRandomPINs.Checked Then
-            If IMaxPinLength >= iMinPinLength Then
+            If iMaxPinLength >= iMinPinLength Then
                 Return True
             Else
                 MsgBox("Maximum pin length cannot be less than minimum pin length")

@@ -242,15 +242,15 @@ Public Class Page4_Execute
 
                     'start pulling needed data from grid
                     Try
-                        strAlias = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComman(row.Cells("Alias").Value().ToString)
-                        strFirstName = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComman(row.Cells("FirstName").Value().ToString)
-                        strLastName = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComman(row.Cells("LastName").Value().ToString)
-                        strDisplayName = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComman(row.Cells("DisplayName").Value().ToString)
+                        strAlias = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComma(row.Cells("Alias").Value().ToString)
+                        strFirstName = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComma(row.Cells("FirstName").Value().ToString)
+                        strLastName = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComma(row.Cells("LastName").Value().ToString)
+                        strDisplayName = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComma(row.Cells("DisplayName").Value().ToString)
 
-                        strExtension = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComman(row.Cells("DTMFAccessId").Value().ToString)
+                        strExtension = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComma(row.Cells("DTMFAccessId").Value().ToString)
                         ' Left unquoted because it is passed to the server as-is.
                         strHomeServerObjectID = row.Cells("ObjectId").Value.ToString
-                        strEmailAddress = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComman(row.Cells("EmailAddress").Value.ToString)
+                        strEmailAddress = oConnection.oDBFunctions.strWrapWithQuotesIfContainsComma(row.Cells("EmailAddress").Value.ToString)
 
                     Catch ex As Exception
                         If Debugger.IsAttached Then Debugger.Break()
@@ -283,7 +283,7 @@ Public Class Page4_Execute
                                 oLog.Log("(error) restting PIN:" & strError, True, True, False, False, False, False)
                                 ' From here strNewPin holds this error text instead of a PIN, so
                                 ' the CSV row carries the error message and no email is sent.
-                                strNewPin = "(error) restting PIN:" & oConnection.oDBFunctions.strWrapWithQuotesIfContainsComman(strError)
+                                strNewPin = "(error) restting PIN:" & oConnection.oDBFunctions.strWrapWithQuotesIfContainsComma(strError)
                             End If
                         Else
                             'invalid PIN number
@@ -417,7 +417,7 @@ Public Class Page4_Execute
         Dim row As Infragistics.Win.UltraWinGrid.UltraGridRow
         Dim strError As String = ""
         Dim strSubscriberObjectID As String = ""
-        Dim strMSExID As String = ""
+        Dim strExtension As String = ""
         Dim strPassword As String = ""
         Dim strPIN As String = ""
         Dim strAlias As String = ""
@@ -433,7 +433,7 @@ Public Class Page4_Execute
                 Try
                     strAlias = row.Cells("Alias").Value().ToString
 
-                    strMSExID = row.Cells("DTMFAccessID").Value().ToString
+                    strExtension = row.Cells("DTMFAccessID").Value().ToString
                     strPIN = row.Cells("PIN").Value().ToString
                     strPassword = row.Cells("Password").Value().ToString
                     strSubscriberObjectID = row.Cells("ObjectID").Value.ToString

@@ -110,7 +110,7 @@ Public Class ClsDbFunctions
 
     End Function
 
-    Public Function WrapWithQuotesIfContainsComman(ByVal strString As String) As String
+    Public Function WrapWithQuotesIfContainsComma(ByVal strString As String) As String
         Dim strReturn As String = ""
 
         If (Len(strString) <> 0) Then

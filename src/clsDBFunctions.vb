@@ -150,9 +150,9 @@ Public Class clsDBFunctions
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     'used for output files - surround a string with quotes if it contains a comma - otherwise .csv
     'file gets screwed up
-    Public Function strWrapWithQuotesIfContainsComman(ByVal strString As String) As String
+    Public Function strWrapWithQuotesIfContainsComma(ByVal strString As String) As String
 
-        strWrapWithQuotesIfContainsComman = ""
+        strWrapWithQuotesIfContainsComma = ""
 
 
         'check for length of string in put
@@ -162,13 +162,13 @@ Public Class clsDBFunctions
 
         'surround with quotes if the string contains a comma, doubling any quotes inside it
         If strString.Contains(",") Then
-            strWrapWithQuotesIfContainsComman = ControlChars.Quote & strString.Trim.Replace(ControlChars.Quote, ControlChars.Quote & ControlChars.Quote) & ControlChars.Quote
+            strWrapWithQuotesIfContainsComma = ControlChars.Quote & strString.Trim.Replace(ControlChars.Quote, ControlChars.Quote & ControlChars.Quote) & ControlChars.Quote
         Else
-            strWrapWithQuotesIfContainsComman = strString.Trim
+            strWrapWithQuotesIfContainsComma = strString.Trim
         End If
 
 
-    End Function 'strWrapWithQuotesIfContainsComman
+    End Function 'strWrapWithQuotesIfContainsComma
 
     'command strings are 1) set up at start 2) continued with paramters 3) executed with the Execute function
     'if audit info is requested then the login alias and the application name are added to the command
