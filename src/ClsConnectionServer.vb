@@ -32,7 +32,7 @@ Public Class ClsConnectionServer
     Dim _odbcServer As String
     Private _odbcConnectionStatus As ConnectionStatus = ConnectionStatus.OffLine
 
-    Public oDBFunctions As ClsDbFunctions
+    Public oDBFunctions As clsDBFunctions
     Public OdbcConnection As New System.Data.Odbc.OdbcConnection
     Private ReadOnly _instanceClassIndex As Integer
 
@@ -45,7 +45,7 @@ Public Class ClsConnectionServer
         _classInstanceCount += 1
         _instanceClassIndex = _classInstanceCount
         _odbcConnectionStatus = ConnectionStatus.OffLine
-        oDBFunctions = New ClsDbFunctions(Me)
+        oDBFunctions = New clsDBFunctions(Me)
     End Sub
     Public ReadOnly Property VersionString As String
         Get
@@ -237,7 +237,6 @@ Public Class ClsConnectionServer
         oConnectionString("Host") = strServerName
         oConnectionString("UID") = strLoginName
         oConnectionString("PWD") = strPassword
-        Dim strConn As String = oConnectionString.ConnectionString
 
         ' As in LoginOdbcBackground, an open connection is reported as Connected and kept.
         If OdbcConnection.State = ConnectionState.Open Then
@@ -245,7 +244,7 @@ Public Class ClsConnectionServer
             Return True
         End If
         _odbcServer = strServerName
-        OdbcConnection.ConnectionString = strConn
+        OdbcConnection.ConnectionString = oConnectionString.ConnectionString
         Try
             OdbcConnection.Open()
         Catch ex As OdbcException
@@ -269,7 +268,6 @@ Public Class ClsConnectionServer
     ''' </summary>
     Public Function LoginOdbcBackground(ByVal strLoginName As String, ByVal strPassword As String, ByVal strServerName As String) As Boolean
 
-        Dim strConn As String
         _odbcLastError = ""
         _odbcConnectionStatus = ConnectionStatus.LoginPending
         RaiseEvent ConnectionStatusChange(Me)
@@ -289,9 +287,8 @@ Public Class ClsConnectionServer
         oConnectionString("Host") = strServerName
         oConnectionString("UID") = strLoginName
         oConnectionString("PWD") = strPassword
-        strConn = oConnectionString.ConnectionString
 
-        OdbcConnection.ConnectionString = strConn
+        OdbcConnection.ConnectionString = oConnectionString.ConnectionString
         ' A new worker is made on each call. WithEvents moves the DoWork and RunWorkerCompleted
         ' handlers onto the new instance.
         _backgroundWorker = New BackgroundWorker

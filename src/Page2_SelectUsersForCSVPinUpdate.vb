@@ -282,10 +282,10 @@ Public Class Page2_SelectUsersForCSVPinUpdate
             strExtension = ""
             strPIN = ""
             strPassword = ""
-            If intPosAlias > -1 Then strAlias = aryCSVLine(intPosAlias).ToString
-            If intPosExtension > -1 Then strExtension = aryCSVLine(intPosExtension).ToString
-            If intPosPIN > -1 Then strPIN = aryCSVLine(intPosPIN).ToString
-            If intPosPassword > -1 Then strPassword = aryCSVLine(intPosPassword).ToString
+            If intPosAlias > -1 Then strAlias = aryCSVLine(intPosAlias)
+            If intPosExtension > -1 Then strExtension = aryCSVLine(intPosExtension)
+            If intPosPIN > -1 Then strPIN = aryCSVLine(intPosPIN)
+            If intPosPassword > -1 Then strPassword = aryCSVLine(intPosPassword)
             ' Each bad row is written back with its reason as one extra field, which lines up with
             ' the ERROR_REASON column added to the header.
             If AddSubscriberByAliasOrExtension(strAlias, strExtension, strPIN, strPassword) = False Then

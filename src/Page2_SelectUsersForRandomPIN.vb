@@ -538,10 +538,10 @@ ErrorHandler:
                     strAliasFromCSV = ""
                     strExtensionFromCSV = ""
                     If intAliasCol > -1 Then
-                        strAliasFromCSV = strCSVFields(intAliasCol).ToString
+                        strAliasFromCSV = strCSVFields(intAliasCol)
                     End If
                     If intExtensionCol > -1 Then
-                        strExtensionFromCSV = strCSVFields(intExtensionCol).ToString
+                        strExtensionFromCSV = strCSVFields(intExtensionCol)
                     End If
                     'add users based on extension and/or alias
                     If Not AddSubscriberByAliasOrExtension(strAliasFromCSV, strExtensionFromCSV, iErrorCode) Then

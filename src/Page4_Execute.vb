@@ -111,7 +111,7 @@ Public Class Page4_Execute
         oLog.Log("Connection version=" & oConnection.VersionString, False, True, False, False, False, False)
         oLog.Log("Remote Connection server=" & oConnection.ODBCServerName, False, True, False, False, False, False)
         oLog.Log("Logging into remote Connection server using alias=" & oConnection.ODBCLogin, False, True, False, False, False, False)
-        oLog.Log("Local Windows account info=" & Environment.UserDomainName.ToString & "\" & Environment.UserName.ToString, False, True, False, False, False, False)
+        oLog.Log("Local Windows account info=" & Environment.UserDomainName & "\" & Environment.UserName, False, True, False, False, False, False)
         oLog.Log("*****************************************", False, True, False, False, False, False)
         oLog.Log("", False, True, False, False, False, False)
 
@@ -597,7 +597,6 @@ Public Class Page4_Execute
         'this method sets a new pin value
         '
         strError = ""
-        Dim bSuccess As Boolean = False
 
         ' Each credential change is a separate csp_credentialmodify call carrying only the
         ' parameters added to it. A reset followed by overrides can therefore make up to four
@@ -624,12 +623,7 @@ Public Class Page4_Execute
         oConnection.oDBFunctions.AddCommandParam("pUserObjectID", OdbcType.Char, strSubscriberObjectID)
         oConnection.oDBFunctions.AddCommandParam("pstrCredentials", OdbcType.NVarChar, strNewPIN)
 
-        If oConnection.oDBFunctions.ExecuteProc(strError) Then
-            'ok
-            bSuccess = True
-        End If
-
-        Return bSuccess
+        Return oConnection.oDBFunctions.ExecuteProc(strError)
     End Function
 
     Private Sub setForcePWResetOnNextLogin(ByVal strSubscriberObjectID As String, ByVal iValue As Integer, ByVal bPIN As Boolean)

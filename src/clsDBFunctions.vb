@@ -211,7 +211,7 @@ Public Class clsDBFunctions
             Case OdbcType.NVarChar
 
                 strQuerySafeValue = strQuerySafe(strValue)
-                strCommand &= strParamName.ToString & "='" & strQuerySafeValue & "'::lvarchar,"
+                strCommand &= strParamName & "='" & strQuerySafeValue & "'::lvarchar,"
 
             Case OdbcType.Bit
 
@@ -229,7 +229,7 @@ Public Class clsDBFunctions
             Case OdbcType.DateTime
                 ' The date is parsed with the current culture and sent to whole seconds, e.g.
                 ' 2/3/2020 14:05 becomes '2020-02-03 14:05:00'.
-                strQuerySafeValue = Format(CDate(strValue.ToString), "yyyy-MM-dd HH:mm:ss")
+                strQuerySafeValue = Format(CDate(strValue), "yyyy-MM-dd HH:mm:ss")
                 strCommand &= strParamName & "='" & strQuerySafeValue & "'::datetime year to fraction,"
 
             Case OdbcType.BigInt, OdbcType.Int, OdbcType.SmallInt, OdbcType.TinyInt

@@ -103,7 +103,7 @@ Public Class frmSearchForDL
         Catch ex As Exception
             If Debugger.IsAttached Then Debugger.Break()
             Me.Cursor = Cursors.Default
-            MsgBox("Error updating grid column formats:" & ex.Message.ToString)
+            MsgBox("Error updating grid column formats:" & ex.Message)
         End Try
 
         Me.Cursor = Cursors.Default

@@ -19,7 +19,7 @@ Public Class frmSplash
     End Sub
     Private Sub frmSplash_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Modification for VB2008  Story 1307
-        Me.Top = CInt(iCallingFormTop + 200)
+        Me.Top = iCallingFormTop + 200
         'Modification for VB2008  Story 1307
         Me.Left = CInt(iCallingFormLeft + iCallingFormWidth / 2 - Me.Width / 2)
     End Sub

@@ -29,10 +29,7 @@ Public Class frmWizardPageBase
   End Sub
 
   Private Sub buttonNext_Click(sender As Object, e As EventArgs) Handles buttonNext.Click
-    Dim bOK As Boolean
-
-    bOK = bOKToProceed()
-    If Not bOK Then Exit Sub
+    If Not bOKToProceed() Then Exit Sub
     formNext.Show()
     formNext.Top = Top
     formNext.Left = Left

@@ -61,14 +61,14 @@ Module modMDBSettings
         'Try to do an update first - if that returns a 0 number of records updated, then do an insert
         cmdServer.CommandText = "UPDATE SERVERS Set WindowsLoginName = ?, LoginName = ?, PWHash = ?, Port = ?, LastConnectTime = ?, " _
             & "RootLogin = ? WHERE ServerName = ? and WindowsLoginName = ? AND RootLogin = " & CInt(bRootLogin).ToString
-        cmdServer.Parameters.AddWithValue("WindowsLoginName", System.Environment.UserName.ToString)
+        cmdServer.Parameters.AddWithValue("WindowsLoginName", System.Environment.UserName)
         cmdServer.Parameters.AddWithValue("LoginName", strLoginName)
         cmdServer.Parameters.AddWithValue("PWHash", Encrypt(strPassword))
         cmdServer.Parameters.AddWithValue("Port", lPort)
         cmdServer.Parameters.AddWithValue("LastConnectTime", FormatDateTime(Now(), DateFormat.GeneralDate))
         cmdServer.Parameters.AddWithValue("RootLogin", bRootLogin)
         cmdServer.Parameters.AddWithValue("ServerNameFilter", strServerName)
-        cmdServer.Parameters.AddWithValue("WindowsLoginNameFilter", System.Environment.UserName.ToString)
+        cmdServer.Parameters.AddWithValue("WindowsLoginNameFilter", System.Environment.UserName)
         Try
             lResult = cmdServer.ExecuteNonQuery
         Catch ex As Exception
@@ -84,7 +84,7 @@ Module modMDBSettings
             cmdServer.Connection = MDBSettingsConnection
             cmdServer.CommandType = CommandType.Text
             cmdServer.CommandText = "INSERT INTO Servers (WindowsLoginName, LoginName, PWHash, ServerName, Port, LastConnectTime, RootLogin) VALUES (?,?,?,?,?,?,?)"
-            cmdServer.Parameters.AddWithValue("WindowsLoginName", System.Environment.UserName.ToString)
+            cmdServer.Parameters.AddWithValue("WindowsLoginName", System.Environment.UserName)
             cmdServer.Parameters.AddWithValue("LoginName", strLoginName)
             cmdServer.Parameters.AddWithValue("PWHash", Encrypt(strPassword))
             cmdServer.Parameters.AddWithValue("ServerName", strServerName)
@@ -120,7 +120,7 @@ Module modMDBSettings
         cmdServer.CommandText = "SELECT * FROM Servers WHERE ServerName = ? AND WindowsLoginName = ?" _
             & " AND RootLogin = " & CInt(bRootLogin).ToString
         cmdServer.Parameters.AddWithValue("ServerName", strServerName)
-        cmdServer.Parameters.AddWithValue("WindowsLoginName", System.Environment.UserName.ToString)
+        cmdServer.Parameters.AddWithValue("WindowsLoginName", System.Environment.UserName)
         Try
             rdrServer = cmdServer.ExecuteReader()
         Catch ex As Exception
@@ -148,7 +148,7 @@ Module modMDBSettings
         cmdServer.Connection = MDBSettingsConnection
         cmdServer.CommandType = CommandType.Text
         cmdServer.CommandText = "SELECT ServerName FROM Servers WHERE WindowsLoginName = ? and RootLogin = " & CInt(bRootLogin).ToString & " ORDER BY LastConnectTime DESC"
-        cmdServer.Parameters.AddWithValue("WindowsLoginName", System.Environment.UserName.ToString)
+        cmdServer.Parameters.AddWithValue("WindowsLoginName", System.Environment.UserName)
         Try
             rdrServer = cmdServer.ExecuteReader
         Catch ex As Exception

@@ -126,9 +126,9 @@ Module modUpdateCheck
         PadVersionString = ""
         If Len(strVersionString) = 0 Then Exit Function
         'Add overrides so we ensure vers numbers are in desired format
-        strversionarray = strVersionString.Split(CType(".", Char))
+        strversionarray = strVersionString.Split("."c)
         For i As Integer = 0 To UBound(strversionarray)
-            strworkversion = strworkversion & strversionarray(i).PadLeft(4, CType("0", Char)) & "."
+            strworkversion = strworkversion & strversionarray(i).PadLeft(4, "0"c) & "."
         Next
         strworkversion = strworkversion.Substring(0, strworkversion.Length - 1)
         PadVersionString = strworkversion
