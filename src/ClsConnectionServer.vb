@@ -122,7 +122,7 @@ Public Class ClsConnectionServer
     ''' completion handler skips the success path. ConnectionStatusChange is raised from this
     ''' thread, so its handlers run off the UI thread.
     ''' </summary>
-    Private Sub BackgroundWorker1_DoWork(ByVal sender As Object,
+    Private Sub _backgroundWorker_DoWork(ByVal sender As Object,
                         ByVal e As System.ComponentModel.DoWorkEventArgs) _
                         Handles _backgroundWorker.DoWork
         Try
@@ -138,7 +138,7 @@ Public Class ClsConnectionServer
     ''' A cancelled result means DoWork has already reported LoginFailed, so that branch has nothing
     ''' left to do.
     ''' </summary>
-    Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object,
+    Private Sub _backgroundWorker_RunWorkerCompleted(ByVal sender As Object,
                                 ByVal e As RunWorkerCompletedEventArgs) _
                                 Handles _backgroundWorker.RunWorkerCompleted
         If e.Error IsNot Nothing Then

@@ -182,7 +182,7 @@ Public Class Page2_SelectUsersForCSVPinUpdate
 
         Dim FilePieces As FileIO.TextFieldParser
 
-        Dim oLog As New clsLogging(False, 30, Nothing, False, False)
+        Dim oLogFile As New clsLogging(False, 30, Nothing, False, False)
 
         If FileIO.FileSystem.FileExists(strCSVPath) = False Then
             MsgBox("Error: CSV File not found in AddUSersFromCSV")
@@ -250,8 +250,8 @@ Public Class Page2_SelectUsersForCSVPinUpdate
 
 
         'Open the file as a log so that any bad rows can be logged
-        oLog.StartLogging("CSV_ERRORS")
-        oLog.LogAsCSV(aryCSVLine, "ERROR_REASON")
+        oLogFile.StartLogging("CSV_ERRORS")
+        oLogFile.LogAsCSV(aryCSVLine, "ERROR_REASON")
 
         'Found an alias or extension improved format
         Me.Cursor = Cursors.WaitCursor
@@ -266,13 +266,13 @@ Public Class Page2_SelectUsersForCSVPinUpdate
                 aryCSVLine = FilePieces.ReadFields()
             Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                 If Debugger.IsAttached Then Stop
-                oLog.Log("(error) could not parse line from file:" & ex.Message, False, True, False, False, False, False)
+                oLogFile.Log("(error) could not parse line from file:" & ex.Message, False, True, False, False, False, False)
                 intBadRows = intBadRows + 1
                 Continue Do
             End Try
             If UBound(aryCSVLine) <> intColMax Then
                 'Wrong number of columns
-                oLog.LogAsCSV(aryCSVLine, "Invalid number of columns in this line")
+                oLogFile.LogAsCSV(aryCSVLine, "Invalid number of columns in this line")
                 intBadRows = intBadRows + 1
                 Continue Do
             End If
@@ -291,14 +291,14 @@ Public Class Page2_SelectUsersForCSVPinUpdate
             If AddSubscriberByAliasOrExtension(strAlias, strExtension, strPIN, strPassword) = False Then
                 'No matching subscriber found
                 intBadRows = intBadRows + 1
-                oLog.LogAsCSV(aryCSVLine, "No matching user found for alias and/or extension")
+                oLogFile.LogAsCSV(aryCSVLine, "No matching user found for alias and/or extension")
             Else
                 intGoodRows = intGoodRows + 1
             End If
 
         Loop
 
-        oLog.StopLogging()
+        oLogFile.StopLogging()
         Try
             FilePieces.Close()
         Catch
@@ -321,12 +321,12 @@ Public Class Page2_SelectUsersForCSVPinUpdate
         ' and a failed delete is ignored.
         If intBadRows > 0 Then
             If MsgBox("Review the CSV parsing error output now?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                Process.Start("notepad.exe", oLog.CurrentLogFileName)
+                Process.Start("notepad.exe", oLogFile.CurrentLogFileName)
             End If
         Else
             'No parsing errors - delete the bad row CSV output file
             Try
-                File.Delete(oLog.CurrentLogFileName)
+                File.Delete(oLogFile.CurrentLogFileName)
             Catch
             End Try
         End If
