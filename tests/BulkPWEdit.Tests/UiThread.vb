@@ -13,10 +13,24 @@ Friend Module UiThread
 
     Private ReadOnly oWork As New BlockingCollection(Of Action)
     Private oThread As Thread
+    Private strHeldBy As String
+    Private iUiTaskId As Integer
+    Private Const iGetTidCall As Integer = 186
 
-    Public Sub Run(ByVal oAction As Action)
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Function syscall(ByVal iNumber As Integer) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Runs oAction on the UI thread. A test that holds that thread past the time allowed fails with
+    ''' the forms open and the kernel call the thread waits in; the tests after it fail at once and
+    ''' name it, instead of each waiting out its own time.
+    ''' </summary>
+    Public Sub Run(ByVal oAction As Action, <Runtime.CompilerServices.CallerMemberName> Optional ByVal strTest As String = "")
+        If strHeldBy IsNot Nothing Then Throw New TimeoutException("the UI thread is still held by " & strHeldBy)
         If oThread Is Nothing Then
             oThread = New Thread(Sub()
+                                     iUiTaskId = syscall(iGetTidCall)
                                      SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
                                      For Each oItem As Action In oWork.GetConsumingEnumerable()
                                          oItem()
@@ -36,7 +50,13 @@ Friend Module UiThread
                           End Try
                           oDone.Set()
                       End Sub)
-            If Not oDone.Wait(TimeSpan.FromSeconds(90)) Then Throw New TimeoutException("windows still open: " & String.Join(" | ", UiDriver.Messages))
+            If Not oDone.Wait(TimeSpan.FromSeconds(90)) Then
+                strHeldBy = strTest
+                Throw New TimeoutException("windows still open: " & String.Join(" | ", UiDriver.Messages) & "; forms: " &
+                    String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & If(f.Modal, " (modal)", ""))) &
+                    "; the UI thread waits in " & IO.File.ReadAllText("/proc/self/task/" & iUiTaskId & "/wchan") &
+                    ", system call " & IO.File.ReadAllText("/proc/self/task/" & iUiTaskId & "/syscall").Split(" "c)(0))
+            End If
         End Using
         If oError IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(oError).Throw()
     End Sub
